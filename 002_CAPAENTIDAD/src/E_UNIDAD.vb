@@ -1,0 +1,5 @@
+Imports Microsoft.VisualBasic
+
+Public Class E_UNIDAD
+
+End Class
