@@ -45,7 +45,7 @@ UPDATE EMPLEADO e SET e.Estado = Estado WHERE e.Codigo = Codigo //
 CREATE PROCEDURE SPR_USUARIO(Usuario VARCHAR(50), Contraseña VARCHAR(100))
 SELECT e.Codigo, e.Nombre, e.Apellidos, e.Usuario, e.Cargo, c.Descripcion AS DescCargo
 FROM EMPLEADO e LEFT JOIN CARGO c ON c.idCargo = e.Cargo
-WHERE e.Usuario = Usuario AND e.Password = Contraseña AND e.Estado = 1 //
+WHERE e.Usuario = Usuario AND BINARY e.Password = BINARY Contraseña AND e.Estado = 1 //
 
 CREATE PROCEDURE SPR_VALIDAR_USUARIO(Usuario VARCHAR(50))
 SELECT e.Codigo, e.Nombre, e.Apellidos, e.Usuario, e.Estado FROM EMPLEADO e WHERE e.Usuario = Usuario //
