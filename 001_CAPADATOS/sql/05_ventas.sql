@@ -1,28 +1,28 @@
 -- Customer quotes, delivery notes, invoices, receipts and the stock card (kardex). A document's
--- number is the next one in its series.
+-- number is the next one of its kind, since its queries find it by number alone.
 CREATE TABLE PROFORMA (
   NroSerie VARCHAR(4) NOT NULL, NroProforma VARCHAR(8) NOT NULL, IdCliente INT, IdEmpleado INT, FormaPago VARCHAR(50), FechaEmision DATE,
   FechaVenc DATE, Destino VARCHAR(200), IdEjecutivo INT, IdRevisado INT, TipoMoneda INT, ValorMoneda DECIMAL(10,4), Total DECIMAL(12,2),
-  Estado INT NOT NULL DEFAULT 1, PRIMARY KEY (NroSerie, NroProforma));
+  Estado INT NOT NULL DEFAULT 1, PRIMARY KEY (NroProforma));
 CREATE TABLE PROFORMA_DETALLE (
   Item INT AUTO_INCREMENT PRIMARY KEY, NroProforma VARCHAR(8) NOT NULL, IdArticulo INT NOT NULL, Cantidad DOUBLE NOT NULL,
   Precio DECIMAL(12,2) NOT NULL, Importe DECIMAL(12,2) NOT NULL);
 CREATE TABLE GUIA_REMISION (
   NroSerie VARCHAR(4) NOT NULL, NroGuia VARCHAR(6) NOT NULL, IdCliente INT, FechaEmision DATE, FechaTraslado DATE, PuntoPartida VARCHAR(200),
-  PuntoLlegada VARCHAR(200), IdEmpleado INT, Estado INT NOT NULL DEFAULT 1, PRIMARY KEY (NroSerie, NroGuia));
+  PuntoLlegada VARCHAR(200), IdEmpleado INT, Estado INT NOT NULL DEFAULT 1, PRIMARY KEY (NroGuia));
 CREATE TABLE GUIA_REMISION_DETALLE (
   Item INT AUTO_INCREMENT PRIMARY KEY, NroGuia VARCHAR(6) NOT NULL, IdArticulo INT NOT NULL, Cantidad DOUBLE NOT NULL);
 CREATE TABLE FACTURA (
   NroSerie VARCHAR(4) NOT NULL, NroFactura VARCHAR(6) NOT NULL, IdCliente INT, IdEmpleado INT, FechaEmision DATE, NroGuiaRemision VARCHAR(6),
   Igv DECIMAL(12,2), TipoMoneda VARCHAR(10), ValorMoneda DECIMAL(10,4), Total DECIMAL(12,2), Estado INT NOT NULL DEFAULT 1,
-  PRIMARY KEY (NroSerie, NroFactura));
+  PRIMARY KEY (NroFactura));
 CREATE TABLE FACTURA_DETALLE (
   Item INT AUTO_INCREMENT PRIMARY KEY, NroFactura VARCHAR(6) NOT NULL, IdArticulo INT NOT NULL, Cantidad DOUBLE NOT NULL,
   Precio DECIMAL(12,2) NOT NULL, Importe DECIMAL(12,2) NOT NULL);
 CREATE TABLE BOLETA (
   NroSerie VARCHAR(4) NOT NULL, NroBoleta VARCHAR(6) NOT NULL, IdCliente INT, IdEmpleado INT, FechaEmision DATE, NroGuiaRemision VARCHAR(6),
   Igv DECIMAL(12,2), TipoMoneda VARCHAR(10), ValorMoneda DECIMAL(10,4), Total DECIMAL(12,2), Estado INT NOT NULL DEFAULT 1,
-  PRIMARY KEY (NroSerie, NroBoleta));
+  PRIMARY KEY (NroBoleta));
 CREATE TABLE BOLETA_DETALLE (
   Item INT AUTO_INCREMENT PRIMARY KEY, NroBoleta VARCHAR(6) NOT NULL, IdArticulo INT NOT NULL, Cantidad DOUBLE NOT NULL,
   Precio DECIMAL(12,2) NOT NULL, Importe DECIMAL(12,2) NOT NULL);
@@ -50,7 +50,7 @@ CREATE PROCEDURE SP_REGISTRAR_PROFORMA(NroProforma VARCHAR(8), NroSerie VARCHAR(
   FechaVenc DATE, Destino VARCHAR(200), IdEjecutivo INT, IdRevisado INT, TipoMoneda INT, ValorMoneda DECIMAL(10,4),
   OUT NroProf VARCHAR(8), DETALLE LONGTEXT)
 BEGIN
-  SELECT LPAD(IFNULL(MAX(CAST(pf.NroProforma AS UNSIGNED)), 0) + 1, 8, '0') INTO NroProf FROM PROFORMA pf WHERE pf.NroSerie = NroSerie;
+  SELECT LPAD(IFNULL(MAX(CAST(pf.NroProforma AS UNSIGNED)), 0) + 1, 8, '0') INTO NroProf FROM PROFORMA pf;
   INSERT INTO PROFORMA (NroSerie, NroProforma, IdCliente, IdEmpleado, FormaPago, FechaEmision, FechaVenc, Destino, IdEjecutivo, IdRevisado,
     TipoMoneda, ValorMoneda, Total)
   SELECT NroSerie, NroProf, IdCliente, IdEmpleado, FormaPago, CURDATE(), FechaVenc, Destino, IdEjecutivo, IdRevisado, TipoMoneda, ValorMoneda,
@@ -85,7 +85,7 @@ FROM PROFORMA_DETALLE d LEFT JOIN ARTICULO a ON a.idArticulo = d.IdArticulo WHER
 CREATE PROCEDURE SP_REGISTRAR_GUIA_REMISION(NroSerie VARCHAR(4), IdCliente INT, FechaTraslado DATE, PuntoPartida VARCHAR(200),
   PuntoLlegada VARCHAR(200), IdEmpleado INT, OUT NroGuiaRemision VARCHAR(6), DETALLE LONGTEXT)
 BEGIN
-  SELECT LPAD(IFNULL(MAX(CAST(g.NroGuia AS UNSIGNED)), 0) + 1, 6, '0') INTO NroGuiaRemision FROM GUIA_REMISION g WHERE g.NroSerie = NroSerie;
+  SELECT LPAD(IFNULL(MAX(CAST(g.NroGuia AS UNSIGNED)), 0) + 1, 6, '0') INTO NroGuiaRemision FROM GUIA_REMISION g;
   INSERT INTO GUIA_REMISION (NroSerie, NroGuia, IdCliente, FechaEmision, FechaTraslado, PuntoPartida, PuntoLlegada, IdEmpleado)
   VALUES (NroSerie, NroGuiaRemision, IdCliente, CURDATE(), FechaTraslado, PuntoPartida, PuntoLlegada, IdEmpleado);
   INSERT INTO GUIA_REMISION_DETALLE (NroGuia, IdArticulo, Cantidad)
@@ -116,7 +116,7 @@ FROM GUIA_REMISION_DETALLE d LEFT JOIN ARTICULO a ON a.idArticulo = d.IdArticulo
 CREATE PROCEDURE SP_REGISTRAR_FACTURA(NroSerie VARCHAR(4), IdCliente INT, IdEmpleado INT, FechaEmision DATE, NroGuiaRemision VARCHAR(6),
   Igv DECIMAL(12,2), TipoMoneda VARCHAR(10), ValorMoneda DECIMAL(10,4), Estado INT, OUT NroFactura VARCHAR(6), DETALLE LONGTEXT)
 BEGIN
-  SELECT LPAD(IFNULL(MAX(CAST(f.NroFactura AS UNSIGNED)), 0) + 1, 6, '0') INTO NroFactura FROM FACTURA f WHERE f.NroSerie = NroSerie;
+  SELECT LPAD(IFNULL(MAX(CAST(f.NroFactura AS UNSIGNED)), 0) + 1, 6, '0') INTO NroFactura FROM FACTURA f;
   INSERT INTO FACTURA (NroSerie, NroFactura, IdCliente, IdEmpleado, FechaEmision, NroGuiaRemision, Igv, TipoMoneda, ValorMoneda, Estado, Total)
   SELECT NroSerie, NroFactura, IdCliente, IdEmpleado, FechaEmision, NroGuiaRemision, Igv, TipoMoneda, ValorMoneda, Estado, IFNULL(SUM(d.Importe), 0)
   FROM JSON_TABLE(DETALLE, '$[*]' COLUMNS (Importe DECIMAL(12,2) PATH '$[3]')) d;
@@ -146,7 +146,7 @@ UPDATE FACTURA f SET f.Estado = Estado WHERE f.NroFactura = Codigo AND (IFNULL(F
 CREATE PROCEDURE SP_REGISTRAR_BOLETA(NroSerie VARCHAR(4), IdCliente INT, IdEmpleado INT, FechaEmision DATE, NroGuiaRemision VARCHAR(6),
   Igv DECIMAL(12,2), TipoMoneda VARCHAR(10), ValorMoneda DECIMAL(10,4), Estado INT, OUT NroBoleta VARCHAR(6), DETALLE LONGTEXT)
 BEGIN
-  SELECT LPAD(IFNULL(MAX(CAST(b.NroBoleta AS UNSIGNED)), 0) + 1, 6, '0') INTO NroBoleta FROM BOLETA b WHERE b.NroSerie = NroSerie;
+  SELECT LPAD(IFNULL(MAX(CAST(b.NroBoleta AS UNSIGNED)), 0) + 1, 6, '0') INTO NroBoleta FROM BOLETA b;
   INSERT INTO BOLETA (NroSerie, NroBoleta, IdCliente, IdEmpleado, FechaEmision, NroGuiaRemision, Igv, TipoMoneda, ValorMoneda, Estado, Total)
   SELECT NroSerie, NroBoleta, IdCliente, IdEmpleado, FechaEmision, NroGuiaRemision, Igv, TipoMoneda, ValorMoneda, Estado, IFNULL(SUM(d.Importe), 0)
   FROM JSON_TABLE(DETALLE, '$[*]' COLUMNS (Importe DECIMAL(12,2) PATH '$[3]')) d;

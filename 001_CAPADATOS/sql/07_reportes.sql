@@ -52,8 +52,8 @@ FROM VENTA v WHERE v.Estado = 1 AND v.FechaEmision BETWEEN Fecha1 AND Fecha2 GRO
 
 -- opcion: 1 invoices, 2 receipts; any other number, both. Profit: sale amount less quantity times purchase price.
 CREATE PROCEDURE SPR_REPORTE_GANANCIA_PRODUCTO(opcion INT, fecha1 DATE, fecha2 DATE)
-SELECT d.IdArticulo, a.Descripcion, SUM(d.Cantidad) AS Cantidad, SUM(d.Importe) AS Venta, SUM(d.Cantidad * a.PrecioCompra) AS Costo,
-       SUM(d.Importe) - SUM(d.Cantidad * a.PrecioCompra) AS Ganancia
+SELECT d.IdArticulo, a.Descripcion, SUM(d.Cantidad) AS Cantidad, SUM(d.Importe) AS Venta, CAST(SUM(d.Cantidad * a.PrecioCompra) AS DECIMAL(12,2)) AS Costo,
+       CAST(SUM(d.Importe) - SUM(d.Cantidad * a.PrecioCompra) AS DECIMAL(12,2)) AS Ganancia
 FROM VENTA v JOIN VENTA_DETALLE d ON d.Tipo = v.Tipo AND d.Numero = v.Numero JOIN ARTICULO a ON a.idArticulo = d.IdArticulo
 WHERE v.Estado = 1 AND v.FechaEmision BETWEEN fecha1 AND fecha2
   AND (opcion NOT IN (1, 2) OR (opcion = 1 AND v.Tipo = 'FACTURA') OR (opcion = 2 AND v.Tipo = 'BOLETA'))

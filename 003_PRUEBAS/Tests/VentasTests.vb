@@ -26,7 +26,7 @@ Public Class VentasTests
         Dim filas As Integer = New ClsHelper().HelperMnt33("SP_REGISTRAR_PROFORMA", "", "009", cliente, 1, "CREDITO", "2026-12-31", "Obra", 1, 1,
                                                             Detalle({a1.idArticulo, 1, 25.5}))
         Assert.True(filas > 0)
-        Assert.Contains("00000001", Columna(New D_Proyecto().MostrarProformaProyectosDAL(New E_Proyecto With {.CodigoCliente = CStr(cliente)}), "NroProforma"))
+        Assert.Equal({"009"}, Columna(New D_Proyecto().MostrarProformaProyectosDAL(New E_Proyecto With {.CodigoCliente = CStr(cliente)}), "NroSerie"))
     End Sub
 
     <Fact>
