@@ -3,10 +3,7 @@ Public Class CatalogoTests
 
     <Fact>
     Public Sub Articulo()
-        Dim linea As New E_LineaArticulo With {.Descripcion = Unico("Linea "), .Estado = 1}
-        Dim datosLinea As New D_LineaArticulo
-        datosLinea.RegistrarLineaArticuloDAL(linea)
-        linea.Codigo = CInt(datosLinea.MostrarLineaArticuloDAL(New E_LineaArticulo With {.TipoFiltro = 1, .Filtro = linea.Descripcion, .Estado = 1}).Rows(0)("Codigo"))
+        Dim linea As E_LineaArticulo = NuevaLinea("Linea ")
         Dim articulo As E_Articulo = NuevoArticulo("Martillo de carpintero", linea.Codigo)
         Assert.True(articulo.idArticulo > 0)
 
@@ -61,10 +58,7 @@ Public Class CatalogoTests
 
     <Fact>
     Public Sub Subcategorias()
-        Dim datosLinea As New D_LineaArticulo
-        Dim linea As New E_LineaArticulo With {.Descripcion = Unico("Jardin "), .Estado = 1}
-        datosLinea.RegistrarLineaArticuloDAL(linea)
-        linea.Codigo = CInt(datosLinea.MostrarLineaArticuloDAL(New E_LineaArticulo With {.TipoFiltro = 1, .Filtro = linea.Descripcion, .Estado = 1}).Rows(0)("Codigo"))
+        Dim linea As E_LineaArticulo = NuevaLinea("Jardin ")
         Dim datosSub As New D_Subcategoria
         Dim id As Integer = datosSub.RegistrarSubCategoriaDAL(New E_Subcategoria With {.opcion = 1, .Descripcion = "Mangueras", .idLinea = linea.Codigo, .estado = 1})
         Dim inactiva As Integer = datosSub.RegistrarSubCategoriaDAL(New E_Subcategoria With {.opcion = 1, .Descripcion = "Podadoras", .idLinea = linea.Codigo, .estado = 0})

@@ -60,7 +60,8 @@ Public Class ComprasTests
     <Fact>
     Public Sub CotizacionProveedorYOrdenDeCompra()
         Dim proveedor As E_Proveedor = NuevoProveedor("Distribuidora Pacifico")
-        Dim a1 As E_Articulo = NuevoArticulo("Alambre N16")
+        Dim linea As E_LineaArticulo = NuevaLinea("Ferreteria ")
+        Dim a1 As E_Articulo = NuevoArticulo("Alambre N16", linea.Codigo)
         Dim a2 As E_Articulo = NuevoArticulo("Clavo 3 pulgadas")
         Dim cotizacion As New E_Proforma With {.NroProforma = "", .NroSerie = "001", .IdProveedor = proveedor.IdProveedor, .IdEmpleado = 1,
             .FormaPago = "CREDITO 30", .FechaVenc = "2026-12-30", .Destino = "Almacen", .IdEjecutivo = 1, .IdRevisado = 1, .TipoMoneda = 1,
@@ -110,7 +111,7 @@ Public Class ComprasTests
         datos.Datos_Registrar_Proveedor_Producto(precio)
         Assert.Equal("4.50", Columna(datosOC.RecuperarProductoActualizadoDAL(New E_OrdenCompra With {.IdProv = proveedor.IdProveedor, .IdProd = a1.idArticulo}), "PrecioCompra")(0))
         Assert.Equal({"Alambre N16"}, Columna(datosOC.MostrarArticulosDAL(New E_OrdenCompra With {.TipoFiltro = 0, .Linea = 0, .IdProv = proveedor.IdProveedor, .Estado = 1}), "Descripcion"))
-        Assert.Equal(0, New D_Articulo().ListarLineaArticulosProveedorDAL(New E_Articulo With {.IdProveedor = proveedor.IdProveedor}).Rows.Count)
+        Assert.Equal({linea.Descripcion}, Columna(New D_Articulo().ListarLineaArticulosProveedorDAL(New E_Articulo With {.IdProveedor = proveedor.IdProveedor}), "Descripcion"))
 
         Assert.Equal(1, datosProyecto.CambiarEstadoProyectoDAL(New E_Proyecto With {.Codigo = proyecto.Codigo, .Estado = 0}))
     End Sub

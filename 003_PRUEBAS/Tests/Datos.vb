@@ -17,6 +17,14 @@ Module Datos
         Return articulo
     End Function
 
+    Public Function NuevaLinea(prefijo As String) As E_LineaArticulo
+        Dim linea As New E_LineaArticulo With {.Descripcion = Unico(prefijo), .Estado = 1}
+        Dim datos As New D_LineaArticulo
+        datos.RegistrarLineaArticuloDAL(linea)
+        linea.Codigo = CInt(datos.MostrarLineaArticuloDAL(New E_LineaArticulo With {.TipoFiltro = 1, .Filtro = linea.Descripcion, .Estado = 1}).Rows(0)("Codigo"))
+        Return linea
+    End Function
+
     Public Function NuevoCliente(nombre As String) As Integer
         Return New D_Cliente().RegistrarClientesDAL(New E_Cliente With {.TipoDoc = 2, .NroDoc = Unico("20"), .Nombre = nombre, .Estado = 1})
     End Function

@@ -3,11 +3,8 @@ Public Class ReportesTests
     Private Shared ReadOnly Preparado As Lazy(Of Object()) = New Lazy(Of Object())(AddressOf Registrar)
 
     Private Shared Function Registrar() As Object()
-        Dim linea As New E_LineaArticulo With {.Descripcion = Unico("Reportes "), .Estado = 1}
-        Dim datosLinea As New D_LineaArticulo
-        datosLinea.RegistrarLineaArticuloDAL(linea)
-        Dim idLinea As Integer = CInt(datosLinea.MostrarLineaArticuloDAL(New E_LineaArticulo With {.TipoFiltro = 1, .Filtro = linea.Descripcion, .Estado = 1}).Rows(0)("Codigo"))
-        Dim articulo As E_Articulo = NuevoArticulo(Unico("Taladro "), idLinea, 60)
+        Dim linea As E_LineaArticulo = NuevaLinea("Reportes ")
+        Dim articulo As E_Articulo = NuevoArticulo(Unico("Taladro "), linea.Codigo, 60)
         Dim clientes As Integer() = {NuevoCliente(Unico("Cliente A ")), NuevoCliente(Unico("Cliente B "))}
         Dim empleados As Integer() = {NuevoEmpleado(Unico("Vendedor A")), NuevoEmpleado(Unico("Vendedor B"))}
         Call New D_Factura().RegistrarFacturaDAL(Detalle({articulo.idArticulo, 2, 100}), New E_Factura With {.Serie = "F032", .IdCliente = clientes(0),
