@@ -205,12 +205,12 @@ Public Class ConexionTds
     Private Sub Transaccion(r As Lector, w As Escritor)
         r.SaltarCabeceras()
         Dim pedido As Integer = r.U16()
+        If pedido = 5 Then descriptorTransaccion += 1
         Dim descriptor As Byte() = New Byte() {8}.Concat(BitConverter.GetBytes(descriptorTransaccion)).ToArray()
         Select Case pedido
             Case 5
                 Ejecutar("START TRANSACTION")
-                descriptorTransaccion += 1
-                w.CambioEntorno(8, New Byte() {8}.Concat(BitConverter.GetBytes(descriptorTransaccion)).ToArray(), New Byte() {0})
+                w.CambioEntorno(8, descriptor, New Byte() {0})
             Case 7
                 Ejecutar("COMMIT")
                 w.CambioEntorno(9, New Byte() {0}, descriptor)
