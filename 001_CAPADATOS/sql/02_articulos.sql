@@ -30,7 +30,7 @@ DELIMITER //
 CREATE PROCEDURE SP_LISTAR_ARTICULO(TipoFiltro INT, Filtro VARCHAR(200), Linea INT, Estado INT)
 SELECT a.idArticulo, a.Codigo, a.CodigoFila, a.idLinea, l.Descripcion AS Linea, a.Descripcion, a.UnidadMedida, a.Stock,
        a.Precio, a.PrecioCompra, a.CodMarca, m.Descripcion AS Marca, a.TipoMoneda, a.StockMinimo, a.StockMaximo,
-       a.CantUnidades, a.idCaracteristica, a.idModoVenta, a.idSubCategoria, a.Descuento, a.Estado
+       a.CantUnidades, a.idCaracteristica, a.idModoVenta, a.idSubCategoria, a.Descuento, a.FecActualiza, a.Estado
 FROM ARTICULO a LEFT JOIN LINEA_ARTICULO l ON l.Codigo = a.idLinea LEFT JOIN MARCA m ON m.Codigo = a.CodMarca
 WHERE a.Estado = Estado AND (Linea = 0 OR a.idLinea = Linea)
   AND (TipoFiltro NOT IN (1, 2) OR (TipoFiltro = 1 AND a.Descripcion LIKE CONCAT('%', Filtro, '%'))

@@ -1,4 +1,5 @@
 -- Suppliers with their contacts, accounts and prices; supplier quotes; projects; purchase orders.
+-- A quote or order is stored all or nothing: a refused line rolls it back, and the error reaches the caller.
 CREATE TABLE PROVEEDOR (
   IdProveedor INT AUTO_INCREMENT PRIMARY KEY, Nombre VARCHAR(150), RazonSocial VARCHAR(150), Ruc VARCHAR(20), Direccion VARCHAR(200),
   NroTelefonoGeneral VARCHAR(20), Estado INT NOT NULL DEFAULT 1);
@@ -100,6 +101,8 @@ CREATE PROCEDURE SP_REGISTRAR_PROFORMA_PROVEEDOR(NroProforma VARCHAR(8), NroSeri
   FormaPago VARCHAR(50), FechaVenc DATE, Destino VARCHAR(200), IdEjecutivo INT, IdRevisado INT, TipoMoneda INT, ValorMoneda DECIMAL(10,4),
   Descuento DECIMAL(12,2), Igv DECIMAL(12,2), OUT NroProf VARCHAR(8), DETALLE LONGTEXT)
 BEGIN
+  DECLARE EXIT HANDLER FOR SQLEXCEPTION BEGIN ROLLBACK; RESIGNAL; END;
+  START TRANSACTION;
   SELECT LPAD(IFNULL(MAX(CAST(pr.NroProforma AS UNSIGNED)), 0) + 1, 8, '0') INTO NroProf FROM PROFORMA_PROVEEDOR pr;
   INSERT INTO PROFORMA_PROVEEDOR (NroProforma, NroSerie, IdProveedor, IdEmpleado, FormaPago, FechaEmision, FechaVenc, Destino, IdEjecutivo,
     IdRevisado, TipoMoneda, ValorMoneda, Descuento, Igv, Total)
@@ -110,12 +113,13 @@ BEGIN
   SELECT NroProf, d.IdArticulo, d.Cantidad, d.Precio, d.Importe
   FROM JSON_TABLE(DETALLE, '$[*]' COLUMNS (IdArticulo INT PATH '$[0]', Cantidad DOUBLE PATH '$[1]', Precio DECIMAL(12,2) PATH '$[2]',
     Importe DECIMAL(12,2) PATH '$[3]')) d;
+  COMMIT;
 END //
 
 -- Opcion: 1 the supplier's quotes, 2 the quote NroProforma; any other number lists every quote.
 CREATE PROCEDURE SP_CONSULTAR_PROFORMA_PROVEEDOR(Opcion INT, IdProveedor INT, NroProforma VARCHAR(8))
-SELECT pr.NroProforma, pr.NroSerie, pr.IdProveedor, p.Nombre AS Proveedor, pr.FechaEmision, pr.FechaVenc, pr.FormaPago, pr.TipoMoneda,
-       pr.Descuento, pr.Igv, pr.Total, pr.Estado
+SELECT pr.NroProforma, pr.NroSerie, pr.IdProveedor, p.Nombre AS Proveedor, pr.IdEmpleado, pr.FechaEmision, pr.FechaVenc, pr.FormaPago,
+       pr.Destino, pr.IdEjecutivo, pr.IdRevisado, pr.TipoMoneda, pr.ValorMoneda, pr.Descuento, pr.Igv, pr.Total, pr.Estado
 FROM PROFORMA_PROVEEDOR pr JOIN PROVEEDOR p ON p.IdProveedor = pr.IdProveedor
 WHERE (Opcion NOT IN (1, 2) OR (Opcion = 1 AND pr.IdProveedor = IdProveedor) OR (Opcion = 2 AND pr.NroProforma = NroProforma))
 ORDER BY pr.NroProforma //
@@ -158,6 +162,8 @@ CREATE PROCEDURE SP_REGISTRAR_ORDEN_COMPRA(NroSerie VARCHAR(4), IdProveedor INT,
   Igv DECIMAL(12,2), TipoMoneda VARCHAR(10), ValorMoneda DECIMAL(10,4), Estado INT, IdEmpleado INT, Descuento DECIMAL(12,2),
   NroProforma VARCHAR(8), OUT NroOC VARCHAR(8), DETALLE LONGTEXT)
 BEGIN
+  DECLARE EXIT HANDLER FOR SQLEXCEPTION BEGIN ROLLBACK; RESIGNAL; END;
+  START TRANSACTION;
   SELECT LPAD(IFNULL(MAX(CAST(o.NroOC AS UNSIGNED)), 0) + 1, 8, '0') INTO NroOC FROM ORDEN_COMPRA o;
   INSERT INTO ORDEN_COMPRA (NroOC, NroSerie, IdProveedor, FechaEmision, FormaPago, IdProyecto, Igv, TipoMoneda, ValorMoneda, Estado,
     IdEmpleado, Descuento, NroProforma, Total)
@@ -168,6 +174,7 @@ BEGIN
   SELECT NroOC, d.IdArticulo, d.Cantidad, d.Precio, d.Importe
   FROM JSON_TABLE(DETALLE, '$[*]' COLUMNS (IdArticulo INT PATH '$[0]', Cantidad DOUBLE PATH '$[1]', Precio DECIMAL(12,2) PATH '$[2]',
     Importe DECIMAL(12,2) PATH '$[3]')) d;
+  COMMIT;
 END //
 
 CREATE PROCEDURE SP_MOSTRAR_PROFORMA(IdProv INT)

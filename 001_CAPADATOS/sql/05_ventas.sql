@@ -1,5 +1,7 @@
 -- Customer quotes, delivery notes, invoices, receipts and the stock card (kardex). A document's
 -- number is the next one of its kind, since its queries find it by number alone.
+-- A quote or note is stored all or nothing: a refused line rolls it back, and the error reaches the caller (invoices and
+-- receipts get this from the transaction that their caller opens).
 CREATE TABLE PROFORMA (
   NroSerie VARCHAR(4) NOT NULL, NroProforma VARCHAR(8) NOT NULL, IdCliente INT, IdEmpleado INT, FormaPago VARCHAR(50), FechaEmision DATE,
   FechaVenc DATE, Destino VARCHAR(200), IdEjecutivo INT, IdRevisado INT, TipoMoneda INT, ValorMoneda DECIMAL(10,4), Total DECIMAL(12,2),
@@ -46,11 +48,14 @@ CREATE VIEW VENTA_DETALLE AS
 
 DELIMITER //
 -- Called with only the older header (no currency, no number asked back), the missing values are NULL.
+-- The number is SET, not SELECTed INTO, which MariaDB would count as a changed row in what HelperMnt33 returns.
 CREATE PROCEDURE SP_REGISTRAR_PROFORMA(NroProforma VARCHAR(8), NroSerie VARCHAR(4), IdCliente INT, IdEmpleado INT, FormaPago VARCHAR(50),
   FechaVenc DATE, Destino VARCHAR(200), IdEjecutivo INT, IdRevisado INT, TipoMoneda INT, ValorMoneda DECIMAL(10,4),
   OUT NroProf VARCHAR(8), DETALLE LONGTEXT)
 BEGIN
-  SELECT LPAD(IFNULL(MAX(CAST(pf.NroProforma AS UNSIGNED)), 0) + 1, 8, '0') INTO NroProf FROM PROFORMA pf;
+  DECLARE EXIT HANDLER FOR SQLEXCEPTION BEGIN ROLLBACK; RESIGNAL; END;
+  START TRANSACTION;
+  SET NroProf = (SELECT LPAD(IFNULL(MAX(CAST(pf.NroProforma AS UNSIGNED)), 0) + 1, 8, '0') FROM PROFORMA pf);
   INSERT INTO PROFORMA (NroSerie, NroProforma, IdCliente, IdEmpleado, FormaPago, FechaEmision, FechaVenc, Destino, IdEjecutivo, IdRevisado,
     TipoMoneda, ValorMoneda, Total)
   SELECT NroSerie, NroProf, IdCliente, IdEmpleado, FormaPago, CURDATE(), FechaVenc, Destino, IdEjecutivo, IdRevisado, TipoMoneda, ValorMoneda,
@@ -60,6 +65,7 @@ BEGIN
   SELECT NroProf, d.IdArticulo, d.Cantidad, d.Precio, d.Importe
   FROM JSON_TABLE(DETALLE, '$[*]' COLUMNS (IdArticulo INT PATH '$[0]', Cantidad DOUBLE PATH '$[1]', Precio DECIMAL(12,2) PATH '$[2]',
     Importe DECIMAL(12,2) PATH '$[3]')) d;
+  COMMIT;
 END //
 
 -- Opcion: 1 the customer's quotes, 2 the quote NroProforma, 3 issued between FechaEmision and FechaVenc; any other number, every quote.
@@ -85,12 +91,15 @@ FROM PROFORMA_DETALLE d LEFT JOIN ARTICULO a ON a.idArticulo = d.IdArticulo WHER
 CREATE PROCEDURE SP_REGISTRAR_GUIA_REMISION(NroSerie VARCHAR(4), IdCliente INT, FechaTraslado DATE, PuntoPartida VARCHAR(200),
   PuntoLlegada VARCHAR(200), IdEmpleado INT, OUT NroGuiaRemision VARCHAR(6), DETALLE LONGTEXT)
 BEGIN
+  DECLARE EXIT HANDLER FOR SQLEXCEPTION BEGIN ROLLBACK; RESIGNAL; END;
+  START TRANSACTION;
   SELECT LPAD(IFNULL(MAX(CAST(g.NroGuia AS UNSIGNED)), 0) + 1, 6, '0') INTO NroGuiaRemision FROM GUIA_REMISION g;
   INSERT INTO GUIA_REMISION (NroSerie, NroGuia, IdCliente, FechaEmision, FechaTraslado, PuntoPartida, PuntoLlegada, IdEmpleado)
   VALUES (NroSerie, NroGuiaRemision, IdCliente, CURDATE(), FechaTraslado, PuntoPartida, PuntoLlegada, IdEmpleado);
   INSERT INTO GUIA_REMISION_DETALLE (NroGuia, IdArticulo, Cantidad)
   SELECT NroGuiaRemision, d.IdArticulo, d.Cantidad
   FROM JSON_TABLE(DETALLE, '$[*]' COLUMNS (IdArticulo INT PATH '$[0]', Cantidad DOUBLE PATH '$[1]')) d;
+  COMMIT;
 END //
 
 -- Opcion: 1 the customer's notes, 2 the note NroGuia, 3 issued between FechaEmision and FechaTraslado; any other number, every note.
@@ -128,7 +137,8 @@ END //
 
 -- Opcion: 1 the invoice Codigo, 2 customer name, 3 issued between Fecha1 and Fecha2; any other number, every invoice.
 CREATE PROCEDURE SP_MOSTRAR_FACTURA(Codigo VARCHAR(6), NombreCliente VARCHAR(150), Opcion INT, Fecha1 DATE, Fecha2 DATE, Estado INT)
-SELECT f.NroFactura, f.NroSerie, f.IdCliente, c.Nombre AS Cliente, c.NroDoc, f.FechaEmision, f.NroGuiaRemision, f.Igv, f.TipoMoneda, f.Total, f.Estado
+SELECT f.NroFactura, f.NroSerie, f.IdCliente, c.Nombre AS Cliente, c.NroDoc, f.FechaEmision, f.NroGuiaRemision, f.Igv, f.TipoMoneda,
+       f.ValorMoneda, f.Total, f.Estado
 FROM FACTURA f JOIN CLIENTE c ON c.Codigo = f.IdCliente
 WHERE f.Estado = Estado
   AND (Opcion NOT IN (1, 2, 3) OR (Opcion = 1 AND f.NroFactura = Codigo) OR (Opcion = 2 AND c.Nombre LIKE CONCAT('%', NombreCliente, '%'))
@@ -158,7 +168,8 @@ END //
 
 -- Opcion: 1 the receipt Codigo, 2 customer name, 3 issued between Fecha1 and Fecha2; any other number, every receipt.
 CREATE PROCEDURE SP_MOSTRAR_BOLETA(Codigo VARCHAR(6), NombreCliente VARCHAR(150), Opcion INT, Fecha1 DATE, Fecha2 DATE, Estado INT)
-SELECT b.NroBoleta, b.NroSerie, b.IdCliente, c.Nombre AS Cliente, c.NroDoc, b.FechaEmision, b.NroGuiaRemision, b.Igv, b.TipoMoneda, b.Total, b.Estado
+SELECT b.NroBoleta, b.NroSerie, b.IdCliente, c.Nombre AS Cliente, c.NroDoc, b.FechaEmision, b.NroGuiaRemision, b.Igv, b.TipoMoneda,
+       b.ValorMoneda, b.Total, b.Estado
 FROM BOLETA b JOIN CLIENTE c ON c.Codigo = b.IdCliente
 WHERE b.Estado = Estado
   AND (Opcion NOT IN (1, 2, 3) OR (Opcion = 1 AND b.NroBoleta = Codigo) OR (Opcion = 2 AND c.Nombre LIKE CONCAT('%', NombreCliente, '%'))
@@ -194,8 +205,9 @@ INSERT INTO KARDEX_DETALLE (Nro_Kardex, OpcionDetalle, idArticulo, Cantidad, Sal
 SELECT MAX(k.Nro_Kardex), OpcionDetalle, idArticulo, Cantidad, Saldo, precio, precioVenta, FechaVenc FROM KARDEX k //
 
 CREATE PROCEDURE USP_KARDEX_LISTAR(KardexFecha1 DATE, KardexFecha2 DATE)
-SELECT k.Nro_Kardex, k.Fecha, k.Opcion, k.Devolucion, k.Descripcion, k.Documento, k.NroDocumento, d.idArticulo, a.Descripcion AS Articulo,
-       d.OpcionDetalle, d.Cantidad, d.Saldo, d.precio, d.precioVenta
+SELECT k.Nro_Kardex, k.Fecha, k.Opcion, k.Devolucion, k.Descripcion, k.idEmpleado, k.Documento, k.NroDocumento, k.DescEnt, k.NroOrden,
+       k.MotivoS, k.ObservacionS, k.NroReq, k.IdProveedor, d.idArticulo, a.Descripcion AS Articulo, d.OpcionDetalle, d.Cantidad, d.Saldo, d.precio,
+       d.precioVenta
 FROM KARDEX k JOIN KARDEX_DETALLE d ON d.Nro_Kardex = k.Nro_Kardex LEFT JOIN ARTICULO a ON a.idArticulo = d.idArticulo
 WHERE k.Fecha BETWEEN KardexFecha1 AND KardexFecha2 ORDER BY k.Fecha, k.Nro_Kardex, d.Item //
 

@@ -78,8 +78,8 @@ WHERE m.FechaRegistro = FechaRegistro AND m.IdCaja = IdCaja AND m.IdEmpleado = I
 
 -- Opcion: the IdOpcion of the movements; 0 for every option.
 CREATE PROCEDURE SPR_REPORTE_CAJA_DIARIO(FechaRegistro DATE, FechaEdicion DATE, IdEmpleado INT, Codigo INT, Opcion INT)
-SELECT m.IdMovimiento, m.FechaRegistro, m.IdOpcion, m.Concepto, m.NroComprobante, m.TipoComprobante, m.FormaPago, m.Importe, m.Impuesto,
-       m.Total, m.Estado
+SELECT m.IdMovimiento, m.FechaRegistro, m.IdOpcion, m.IdCliente, m.Concepto, m.NroComprobante, m.TipoComprobante, m.FormaPago, m.Importe,
+       m.Impuesto, m.Total, m.Observacion, m.Estado
 FROM CAJA_MOVIMIENTO m
 WHERE m.FechaRegistro BETWEEN FechaRegistro AND FechaEdicion AND m.IdEmpleado = IdEmpleado AND m.IdCaja = Codigo AND (Opcion = 0 OR m.IdOpcion = Opcion)
 ORDER BY m.FechaRegistro, m.IdMovimiento //

@@ -53,7 +53,7 @@ Public Class CajaTests
         Dim caja As E_Caja = NuevaCaja("Caja 3")
         Dim movimiento As New E_Caja_Movimiento With {.IdEmpleado = NuevoEmpleado(Unico("Cajera")), .IdCaja = caja.Codigo, .IdCliente = 0,
             .FechaRegistro = "2026-12-14", .IdOpcion = 1, .Concepto = "Apertura", .NroComprobante = "", .TipoComprobante = "", .FormaPago = "EFECTIVO",
-            .Importe = 200, .Impuesto = 0, .Total = 200, .Observacion = "", .Estado = 1}
+            .Importe = 200, .Impuesto = 0, .Total = 200, .Observacion = "Turno manana", .Estado = 1}
         Assert.Equal(0, datos.Validar_Caja_AperturaDAL(movimiento).Rows.Count)
         Assert.Equal(1, datos.RegistrarMovimientoCajaDAL(movimiento))
         Assert.Equal(1, datos.Validar_Caja_AperturaDAL(movimiento).Rows.Count)
@@ -73,6 +73,7 @@ Public Class CajaTests
         Assert.Equal({"59.00", "35.99"}, Columna(datos.ListarReporteCajaDiarioDAL(reporte), "Total"))
         reporte.Opcion = 0
         Assert.Equal(3, datos.ListarReporteCajaDiarioDAL(reporte).Rows.Count)
+        Assert.Equal("Turno manana", Columna(datos.ListarReporteCajaDiarioDAL(reporte), "Observacion")(0))
         Assert.Equal({"294.99"}, Columna(datos.ReporteCaja_X_EmpleadoDAL(reporte), "Total"))
 
         movimiento.Estado = 0

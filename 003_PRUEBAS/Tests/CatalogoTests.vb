@@ -21,6 +21,7 @@ Public Class CatalogoTests
         articulo.PrecioCompra = 8
         articulo.FecActualiza = "2026-12-01"
         Assert.Equal(1, datos.ActualizarPrecioArticuloDAL(articulo))
+        Assert.Equal(#2026-12-01#, CDate(buscar(2, articulo.Codigo, 0, 1).Rows(0)("FecActualiza")))
         Assert.Equal("12.00", Columna(datos.BuscarArticuloCodigoBarraDAL(New E_Articulo With {.Filtro = articulo.Codigo}), "Precio")(0))
         Assert.Contains(articulo.Codigo, Columna(datos.MostrarProductoListarDAL(New E_Articulo With {.TipoFiltro = 1, .Filtro = "Martillo de acero"}), "Codigo"))
         Assert.Equal({"10"}, Columna(datos.MostrarArticulosStockDAL(New E_Articulo With {.TipoFiltro = 2, .Filtro = articulo.Codigo, .Linea = 0}), "Stock"))

@@ -70,6 +70,7 @@ Public Class ComprasTests
         Assert.Equal(8, numero.Length)
         Dim consulta As New E_Proveedor With {.Opcion = 1, .IdProveedor = proveedor.IdProveedor, .NroProforma = numero}
         Assert.Equal("50.00", Columna(datos.Datos_Consular_Proforma_Proveedor(consulta), "Total")(0))
+        Assert.Equal("Almacen", Columna(datos.Datos_Consular_Proforma_Proveedor(consulta), "Destino")(0))
         Assert.Equal({"45.00", "5.00"}, Columna(datos.Datos_Consular_Detalle_Proforma_Proveedor(consulta), "Importe"))
 
         Dim proyecto As New E_Proyecto With {.CodigoCliente = CStr(NuevoCliente("Minera Sur")), .Nombre = "Ampliacion planta", .Descripcion = "Obra",
@@ -114,5 +115,23 @@ Public Class ComprasTests
         Assert.Equal({linea.Descripcion}, Columna(New D_Articulo().ListarLineaArticulosProveedorDAL(New E_Articulo With {.IdProveedor = proveedor.IdProveedor}), "Descripcion"))
 
         Assert.Equal(1, datosProyecto.CambiarEstadoProyectoDAL(New E_Proyecto With {.Codigo = proyecto.Codigo, .Estado = 0}))
+    End Sub
+
+    <Fact>
+    Public Sub OrdenDeCompraConUnDetalleRechazadoNoQueda()
+        Dim proveedor As E_Proveedor = NuevoProveedor("Importadora Callao")
+        Dim articulo As E_Articulo = NuevoArticulo("Brocha 4 pulgadas")
+        Dim datosOC As New D_OrdenCompra
+        Dim orden As New E_OrdenCompra With {.Serie = "001", .IdProv = proveedor.IdProveedor, .FechaEmision = "2026-12-11", .FormaPago = "CONTADO",
+            .IdProyec = 0, .Igv = 0.18, .TipoMoneda = "1", .ValorMoneda = 1, .Estado = 1, .idempleado = 1, .Descuento = 0, .IdProform = ""}
+        Dim anterior As String = datosOC.RegistrarOrdenCompraDAL(Detalle({articulo.idArticulo, 20, 7.6}), orden)
+        Dim ex As SqlException = Assert.Throws(Of SqlException)(
+            Function() datosOC.RegistrarOrdenCompraDAL(Detalle({articulo.idArticulo, 20, 7.6}, {DBNull.Value, 5, 4.05}), orden))
+        Assert.Contains("IdArticulo", ex.Message)
+        Dim siguiente As String = datosOC.RegistrarOrdenCompraDAL(Detalle({articulo.idArticulo, 1, 7.6}), orden)
+        Assert.Equal((CInt(anterior) + 1).ToString("00000000"), siguiente)
+        orden.Opcion = 2
+        orden.NomProveedor = "Importadora Callao"
+        Assert.Equal({anterior, siguiente}, Columna(datosOC.MostrarOrdenCompraDAL(orden), "NroOC"))
     End Sub
 End Class

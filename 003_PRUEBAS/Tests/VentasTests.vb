@@ -25,7 +25,7 @@ Public Class VentasTests
 
         Dim filas As Integer = New ClsHelper().HelperMnt33("SP_REGISTRAR_PROFORMA", "", "009", cliente, 1, "CREDITO", "2026-12-31", "Obra", 1, 1,
                                                             Detalle({a1.idArticulo, 1, 25.5}))
-        Assert.True(filas > 0)
+        Assert.Equal(2, filas)
         Assert.Equal({"009"}, Columna(New D_Proyecto().MostrarProformaProyectosDAL(New E_Proyecto With {.CodigoCliente = CStr(cliente)}), "NroSerie"))
     End Sub
 
@@ -59,9 +59,9 @@ Public Class VentasTests
         Dim a2 As E_Articulo = NuevoArticulo("Rodillo")
         Dim cliente As Integer = NuevoCliente("Pinturas del Centro")
         Dim factura As New E_Factura With {.Serie = "F001", .IdCliente = cliente, .IdEmpleado = 1, .FechaEmision = "2026-11-20", .NroGuia = "",
-            .Igv = 0.18, .TipoMoneda = "1", .ValorMoneda = 1, .Estado = 1}
+            .Igv = 0.18, .TipoMoneda = "1", .ValorMoneda = 3.75, .Estado = 1}
         Dim boleta As New E_Boleta With {.Serie = "B001", .IdCliente = cliente, .IdEmpleado = 1, .FechaEmision = "2026-11-21", .NroGuia = "",
-            .Igv = 0.18, .TipoMoneda = "1", .ValorMoneda = 1, .Estado = 1}
+            .Igv = 0.18, .TipoMoneda = "1", .ValorMoneda = 3.76, .Estado = 1}
         Dim datosFactura As New D_Factura
         Dim datosBoleta As New D_Boleta
         factura.Codigo = datosFactura.RegistrarFacturaDAL(Detalle({a1.idArticulo, 2, 35}, {a2.idArticulo, 3, 8}), factura)
@@ -79,6 +79,9 @@ Public Class VentasTests
             Assert.Contains(factura.Codigo, Columna(datosFactura.MostrarFacturaDAL(factura), "NroFactura"))
             Assert.Contains(boleta.Codigo, Columna(datosBoleta.MostrarBoletaDAL(boleta), "NroBoleta"))
         Next
+        factura.Opcion = 1 : boleta.Opcion = 1
+        Assert.Equal("3.7500", Columna(datosFactura.MostrarFacturaDAL(factura), "ValorMoneda")(0))
+        Assert.Equal("3.7600", Columna(datosBoleta.MostrarBoletaDAL(boleta), "ValorMoneda")(0))
         Assert.Equal({"70.00", "24.00"}, Columna(datosFactura.RecuperarDetalleFacturaDAL(factura), "Importe"))
         Assert.Equal({"35.00", "8.00"}, Columna(datosBoleta.RecuperarDetalleBoletaDAL(boleta), "Importe"))
 
@@ -88,7 +91,6 @@ Public Class VentasTests
         boleta.Filtro = ""
         Assert.Equal(1, datosFactura.ActualizarEstadoFactDAL(factura))
         Assert.Equal(1, datosBoleta.ActualizarEstadoBoletaDAL(boleta))
-        factura.Opcion = 1
         Assert.Contains(factura.Codigo, Columna(datosFactura.MostrarFacturaDAL(factura), "NroFactura"))
     End Sub
 
@@ -108,7 +110,7 @@ Public Class VentasTests
         Dim articulo As E_Articulo = NuevoArticulo("Tubo PVC")
         Dim datos As New D_Kardex
         Dim entrada As New E_Kardex With {.Opcion = 1, .Descripcion = "Compra", .idEmpleado = "1", .Documento = "GUIA", .NroDocumento = "0001",
-            .Fecha = #2026-10-05#, .DescEnt = "Ingreso", .NroOrden = "", .MotivoS = "", .ObservacionS = "", .NroReq = "", .IdProveedor = 0,
+            .Fecha = #2026-10-05#, .DescEnt = "Ingreso", .NroOrden = "OC-0007", .MotivoS = "", .ObservacionS = "", .NroReq = "", .IdProveedor = 0,
             .OpcionDetalle = 1, .idArticulo = CStr(articulo.idArticulo), .Cantidad = 20, .Saldo = 20, .precio = 3, .precioVenta = 5, .FechaVenc = "2027-01-01"}
         Assert.Equal(1, datos.USP_REGISTRAR_KARDEX_DA(entrada))
         Assert.Equal(1, datos.USP_DETALLE_REGISTRAR_KARDEX_DA(entrada))
@@ -120,6 +122,7 @@ Public Class VentasTests
         Dim lista As DataTable = datos.USP_KARDEX_LISTAR_DA(New E_Kardex With {.KardexFecha1 = "2026-10-05", .KardexFecha2 = "2026-10-06"})
         Assert.Equal({"20", "5"}, Columna(lista, "Cantidad"))
         Assert.Equal({"0", "1"}, Columna(lista, "Devolucion"))
+        Assert.Equal("OC-0007", Columna(lista, "NroOrden")(0))
         Dim guia As New E_Kardex With {.Nro_guiaE = CStr(lista.Rows(0)("Nro_Kardex"))}
         Assert.Equal({"Tubo PVC"}, Columna(datos.USP_GUIA_ENTRADA_DETALLE_DA(guia), "Descripcion"))
     End Sub
