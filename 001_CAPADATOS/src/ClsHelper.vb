@@ -106,21 +106,24 @@ Public Class ClsHelper
 
         cmd.CommandType = CommandType.StoredProcedure
         cnx.Open()
-        SqlCommandBuilder.DeriveParameters(cmd)
-        cnt = 0
+        Try
+            SqlCommandBuilder.DeriveParameters(cmd)
+            cnt = 0
 
 
-        For Each par In cmd.Parameters
-            If par.ParameterName <> "@RETURN_VALUE" Then
-                par.Value = argu(cnt)
-                cnt += 1
-            End If
-        Next par
+            For Each par In cmd.Parameters
+                If par.ParameterName <> "@RETURN_VALUE" Then
+                    par.Value = argu(cnt)
+                    cnt += 1
+                End If
+            Next par
 
-        dta = New SqlDataAdapter(cmd)
-        dtt = New DataTable
-        dta.Fill(dtt)
-        cnx.Close()
+            dta = New SqlDataAdapter(cmd)
+            dtt = New DataTable
+            dta.Fill(dtt)
+        Finally
+            cnx.Close()
+        End Try
         Return dtt
 
     End Function
@@ -142,19 +145,22 @@ Public Class ClsHelper
 
         cmd.CommandType = CommandType.StoredProcedure
         cnx.Open()
-        SqlCommandBuilder.DeriveParameters(cmd)
-        cnt = 0
+        Try
+            SqlCommandBuilder.DeriveParameters(cmd)
+            cnt = 0
 
-        For Each par In cmd.Parameters
-            If par.ParameterName <> "@RETURN_VALUE" Then
-                par.Value = argu(cnt)
-                cnt += 1
-            End If
-        Next par
+            For Each par In cmd.Parameters
+                If par.ParameterName <> "@RETURN_VALUE" Then
+                    par.Value = argu(cnt)
+                    cnt += 1
+                End If
+            Next par
 
-        ret = 0
-        ret = cmd.ExecuteNonQuery
-        cnx.Close()
+            ret = 0
+            ret = cmd.ExecuteNonQuery
+        Finally
+            cnx.Close()
+        End Try
         Return ret
 
     End Function
@@ -179,25 +185,28 @@ Public Class ClsHelper
 
         cmd.CommandType = CommandType.StoredProcedure
         cnx.Open()
-        SqlCommandBuilder.DeriveParameters(cmd)
-        output = 0
-        cnt = 0
+        Try
+            SqlCommandBuilder.DeriveParameters(cmd)
+            output = 0
+            cnt = 0
 
-        For Each par In cmd.Parameters
-            If par.ParameterName <> "@RETURN_VALUE" Then
-                If par.Direction = ParameterDirection.InputOutput Then
-                    output = cnt
+            For Each par In cmd.Parameters
+                If par.ParameterName <> "@RETURN_VALUE" Then
+                    If par.Direction = ParameterDirection.InputOutput Then
+                        output = cnt
+                    End If
+                    par.Value = argu(cnt)
+                    cnt += 1
+
                 End If
-                par.Value = argu(cnt)
-                cnt += 1
+            Next par
 
-            End If
-        Next par
-
-        ret = 0
-        ret = cmd.ExecuteNonQuery
-        ret = CInt(cmd.Parameters(output + 1).Value)
-        cnx.Close()
+            ret = 0
+            ret = cmd.ExecuteNonQuery
+            ret = CInt(cmd.Parameters(output + 1).Value)
+        Finally
+            cnx.Close()
+        End Try
         Return ret
     End Function
 
@@ -215,22 +224,25 @@ Public Class ClsHelper
 
         cmd.CommandType = CommandType.StoredProcedure
         cnx.Open()
-        cmd.Parameters.AddWithValue("@NroProforma", NroProforma)
-        cmd.Parameters.AddWithValue("@NroSerie", NroSerie)
-        cmd.Parameters.AddWithValue("@IdCliente", IdCliente)
-        cmd.Parameters.AddWithValue("@IdEmpleado", IdEmpleado)
-        cmd.Parameters.AddWithValue("@FormaPago", FormaPago)
-        cmd.Parameters.AddWithValue("@FechaVenc", FechaVenc)
-        cmd.Parameters.AddWithValue("@Destino", Destino)
-        cmd.Parameters.AddWithValue("@IdEjecutivo", IdEjecutivo)
-        cmd.Parameters.AddWithValue("@IdRevisado", IdRevisado)
-        param = cmd.Parameters.AddWithValue("@DETALLE", dtDetalle)
-        param.SqlDbType = SqlDbType.Structured
-        param.TypeName = "dbo.LocationTableType"
+        Try
+            cmd.Parameters.AddWithValue("@NroProforma", NroProforma)
+            cmd.Parameters.AddWithValue("@NroSerie", NroSerie)
+            cmd.Parameters.AddWithValue("@IdCliente", IdCliente)
+            cmd.Parameters.AddWithValue("@IdEmpleado", IdEmpleado)
+            cmd.Parameters.AddWithValue("@FormaPago", FormaPago)
+            cmd.Parameters.AddWithValue("@FechaVenc", FechaVenc)
+            cmd.Parameters.AddWithValue("@Destino", Destino)
+            cmd.Parameters.AddWithValue("@IdEjecutivo", IdEjecutivo)
+            cmd.Parameters.AddWithValue("@IdRevisado", IdRevisado)
+            param = cmd.Parameters.AddWithValue("@DETALLE", dtDetalle)
+            param.SqlDbType = SqlDbType.Structured
+            param.TypeName = "dbo.LocationTableType"
 
-        retorno = 0
-        retorno = cmd.ExecuteNonQuery
-        cnx.Close()
+            retorno = 0
+            retorno = cmd.ExecuteNonQuery
+        Finally
+            cnx.Close()
+        End Try
         Return retorno
     End Function
     ''' <summary>
@@ -252,31 +264,34 @@ Public Class ClsHelper
 
         cmd.CommandType = CommandType.StoredProcedure
         cnx.Open()
-        cmd.Parameters.AddWithValue("@NroProforma", argu(0))
-        cmd.Parameters.AddWithValue("@NroSerie", argu(1))
-        cmd.Parameters.AddWithValue("@IdCliente", argu(2))
-        cmd.Parameters.AddWithValue("@IdEmpleado", argu(3))
-        cmd.Parameters.AddWithValue("@FormaPago", argu(4))
-        cmd.Parameters.AddWithValue("@FechaVenc", argu(5))
-        cmd.Parameters.AddWithValue("@Destino", argu(6))
-        cmd.Parameters.AddWithValue("@IdEjecutivo", argu(7))
-        cmd.Parameters.AddWithValue("@IdRevisado", argu(8))
-        cmd.Parameters.AddWithValue("@TipoMoneda", argu(9))
-        cmd.Parameters.AddWithValue("@ValorMoneda", argu(10))
+        Try
+            cmd.Parameters.AddWithValue("@NroProforma", argu(0))
+            cmd.Parameters.AddWithValue("@NroSerie", argu(1))
+            cmd.Parameters.AddWithValue("@IdCliente", argu(2))
+            cmd.Parameters.AddWithValue("@IdEmpleado", argu(3))
+            cmd.Parameters.AddWithValue("@FormaPago", argu(4))
+            cmd.Parameters.AddWithValue("@FechaVenc", argu(5))
+            cmd.Parameters.AddWithValue("@Destino", argu(6))
+            cmd.Parameters.AddWithValue("@IdEjecutivo", argu(7))
+            cmd.Parameters.AddWithValue("@IdRevisado", argu(8))
+            cmd.Parameters.AddWithValue("@TipoMoneda", argu(9))
+            cmd.Parameters.AddWithValue("@ValorMoneda", argu(10))
 
-        cmd.Parameters.Add("@NroProf", SqlDbType.VarChar, 8)
-        cmd.Parameters("@NroProf").Direction = ParameterDirection.Output
+            cmd.Parameters.Add("@NroProf", SqlDbType.VarChar, 8)
+            cmd.Parameters("@NroProf").Direction = ParameterDirection.Output
 
 
-        param = cmd.Parameters.AddWithValue("@DETALLE", dtDetalle)
-        param.SqlDbType = SqlDbType.Structured
-        param.TypeName = "dbo.LocationTableType"
+            param = cmd.Parameters.AddWithValue("@DETALLE", dtDetalle)
+            param.SqlDbType = SqlDbType.Structured
+            param.TypeName = "dbo.LocationTableType"
 
-        retorno = ""
-        cmd.ExecuteNonQuery()
-        retorno = CStr(cmd.Parameters("@NroProf").Value)
+            retorno = ""
+            cmd.ExecuteNonQuery()
+            retorno = CStr(cmd.Parameters("@NroProf").Value)
 
-        cnx.Close()
+        Finally
+            cnx.Close()
+        End Try
         Return retorno
     End Function
     ''' <summary>
@@ -298,32 +313,35 @@ Public Class ClsHelper
 
         cmd.CommandType = CommandType.StoredProcedure
         cnx.Open()
-        cmd.Parameters.AddWithValue("@NroProforma", argu(0))
-        cmd.Parameters.AddWithValue("@NroSerie", argu(1))
-        cmd.Parameters.AddWithValue("@IdProveedor", argu(2))
-        cmd.Parameters.AddWithValue("@IdEmpleado", argu(3))
-        cmd.Parameters.AddWithValue("@FormaPago", argu(4))
-        cmd.Parameters.AddWithValue("@FechaVenc", argu(5))
-        cmd.Parameters.AddWithValue("@Destino", argu(6))
-        cmd.Parameters.AddWithValue("@IdEjecutivo", argu(7))
-        cmd.Parameters.AddWithValue("@IdRevisado", argu(8))
-        cmd.Parameters.AddWithValue("@TipoMoneda", argu(9))
-        cmd.Parameters.AddWithValue("@ValorMoneda", argu(10))
-        cmd.Parameters.AddWithValue("@Descuento", argu(11))
-        cmd.Parameters.AddWithValue("@Igv", argu(12))
-        cmd.Parameters.Add("@NroProf", SqlDbType.VarChar, 8)
-        cmd.Parameters("@NroProf").Direction = ParameterDirection.Output
+        Try
+            cmd.Parameters.AddWithValue("@NroProforma", argu(0))
+            cmd.Parameters.AddWithValue("@NroSerie", argu(1))
+            cmd.Parameters.AddWithValue("@IdProveedor", argu(2))
+            cmd.Parameters.AddWithValue("@IdEmpleado", argu(3))
+            cmd.Parameters.AddWithValue("@FormaPago", argu(4))
+            cmd.Parameters.AddWithValue("@FechaVenc", argu(5))
+            cmd.Parameters.AddWithValue("@Destino", argu(6))
+            cmd.Parameters.AddWithValue("@IdEjecutivo", argu(7))
+            cmd.Parameters.AddWithValue("@IdRevisado", argu(8))
+            cmd.Parameters.AddWithValue("@TipoMoneda", argu(9))
+            cmd.Parameters.AddWithValue("@ValorMoneda", argu(10))
+            cmd.Parameters.AddWithValue("@Descuento", argu(11))
+            cmd.Parameters.AddWithValue("@Igv", argu(12))
+            cmd.Parameters.Add("@NroProf", SqlDbType.VarChar, 8)
+            cmd.Parameters("@NroProf").Direction = ParameterDirection.Output
 
 
-        param = cmd.Parameters.AddWithValue("@DETALLE", dtDetalle)
-        param.SqlDbType = SqlDbType.Structured
-        param.TypeName = "dbo.LocationDetProfProveedor"
+            param = cmd.Parameters.AddWithValue("@DETALLE", dtDetalle)
+            param.SqlDbType = SqlDbType.Structured
+            param.TypeName = "dbo.LocationDetProfProveedor"
 
-        retorno = ""
-        cmd.ExecuteNonQuery()
-        retorno = CStr(cmd.Parameters("@NroProf").Value)
+            retorno = ""
+            cmd.ExecuteNonQuery()
+            retorno = CStr(cmd.Parameters("@NroProf").Value)
 
-        cnx.Close()
+        Finally
+            cnx.Close()
+        End Try
         Return retorno
     End Function
 
@@ -346,25 +364,28 @@ Public Class ClsHelper
 
         cmd.CommandType = CommandType.StoredProcedure
         cnx.Open()
-        cmd.Parameters.AddWithValue("@NroSerie", argu(0))
-        cmd.Parameters.AddWithValue("@IdCliente", argu(1))
-        cmd.Parameters.AddWithValue("@FechaTraslado", argu(2))
-        cmd.Parameters.AddWithValue("@PuntoPartida", argu(3))
-        cmd.Parameters.AddWithValue("@PuntoLlegada", argu(4))
-        cmd.Parameters.AddWithValue("@IdEmpleado", argu(5))
+        Try
+            cmd.Parameters.AddWithValue("@NroSerie", argu(0))
+            cmd.Parameters.AddWithValue("@IdCliente", argu(1))
+            cmd.Parameters.AddWithValue("@FechaTraslado", argu(2))
+            cmd.Parameters.AddWithValue("@PuntoPartida", argu(3))
+            cmd.Parameters.AddWithValue("@PuntoLlegada", argu(4))
+            cmd.Parameters.AddWithValue("@IdEmpleado", argu(5))
 
-        cmd.Parameters.Add("@NroGuiaRemision", SqlDbType.VarChar, 6)
-        cmd.Parameters("@NroGuiaRemision").Direction = ParameterDirection.Output
+            cmd.Parameters.Add("@NroGuiaRemision", SqlDbType.VarChar, 6)
+            cmd.Parameters("@NroGuiaRemision").Direction = ParameterDirection.Output
 
-        param = cmd.Parameters.AddWithValue("@DETALLE", dtDetalle)
-        param.SqlDbType = SqlDbType.Structured
-        param.TypeName = "dbo.LocationDetGuiaRemision"
+            param = cmd.Parameters.AddWithValue("@DETALLE", dtDetalle)
+            param.SqlDbType = SqlDbType.Structured
+            param.TypeName = "dbo.LocationDetGuiaRemision"
 
-        retorno = ""
-        cmd.ExecuteNonQuery()
-        retorno = CStr(cmd.Parameters("@NroGuiaRemision").Value)
+            retorno = ""
+            cmd.ExecuteNonQuery()
+            retorno = CStr(cmd.Parameters("@NroGuiaRemision").Value)
 
-        cnx.Close()
+        Finally
+            cnx.Close()
+        End Try
         Return retorno
     End Function
 
@@ -380,30 +401,33 @@ Public Class ClsHelper
 
         cmd.CommandType = CommandType.StoredProcedure
         cnx.Open()
-        cmd.Parameters.AddWithValue("@NroSerie", argu(0))
-        cmd.Parameters.AddWithValue("@IdProveedor", argu(1))
-        cmd.Parameters.AddWithValue("@FechaEmision", argu(2))
-        cmd.Parameters.AddWithValue("@FormaPago", argu(3))
-        cmd.Parameters.AddWithValue("@IdProyecto", argu(4))
-        cmd.Parameters.AddWithValue("@Igv", argu(5))
-        cmd.Parameters.AddWithValue("@TipoMoneda", argu(6))
-        cmd.Parameters.AddWithValue("@ValorMoneda", argu(7))
-        cmd.Parameters.AddWithValue("@Estado", argu(8))
-        cmd.Parameters.AddWithValue("@IdEmpleado", argu(9))
-        cmd.Parameters.AddWithValue("@Descuento", argu(10))
-        cmd.Parameters.AddWithValue("@NroProforma", argu(11))
-        cmd.Parameters.Add("@NroOC", SqlDbType.VarChar, 8)
-        cmd.Parameters("@NroOC").Direction = ParameterDirection.Output
+        Try
+            cmd.Parameters.AddWithValue("@NroSerie", argu(0))
+            cmd.Parameters.AddWithValue("@IdProveedor", argu(1))
+            cmd.Parameters.AddWithValue("@FechaEmision", argu(2))
+            cmd.Parameters.AddWithValue("@FormaPago", argu(3))
+            cmd.Parameters.AddWithValue("@IdProyecto", argu(4))
+            cmd.Parameters.AddWithValue("@Igv", argu(5))
+            cmd.Parameters.AddWithValue("@TipoMoneda", argu(6))
+            cmd.Parameters.AddWithValue("@ValorMoneda", argu(7))
+            cmd.Parameters.AddWithValue("@Estado", argu(8))
+            cmd.Parameters.AddWithValue("@IdEmpleado", argu(9))
+            cmd.Parameters.AddWithValue("@Descuento", argu(10))
+            cmd.Parameters.AddWithValue("@NroProforma", argu(11))
+            cmd.Parameters.Add("@NroOC", SqlDbType.VarChar, 8)
+            cmd.Parameters("@NroOC").Direction = ParameterDirection.Output
 
-        param = cmd.Parameters.AddWithValue("@DETALLE", dtDetalle)
-        param.SqlDbType = SqlDbType.Structured
-        param.TypeName = "dbo.LocationTableTypeOC"
+            param = cmd.Parameters.AddWithValue("@DETALLE", dtDetalle)
+            param.SqlDbType = SqlDbType.Structured
+            param.TypeName = "dbo.LocationTableTypeOC"
 
-        retorno = ""
-        cmd.ExecuteNonQuery()
-        retorno = CStr(cmd.Parameters("@NroOC").Value)
+            retorno = ""
+            cmd.ExecuteNonQuery()
+            retorno = CStr(cmd.Parameters("@NroOC").Value)
 
-        cnx.Close()
+        Finally
+            cnx.Close()
+        End Try
         Return retorno
     End Function
 
@@ -444,8 +468,10 @@ Public Class ClsHelper
             retorno = CStr(cmd.Parameters("@NroFactura").Value)
         Catch ex As Exception
             tran.Rollback()
+            Throw
+        Finally
+            cnx.Close()
         End Try
-        cnx.Close()
         Return retorno
     End Function
 
@@ -488,8 +514,10 @@ Public Class ClsHelper
             retorno = CStr(cmd.Parameters("@NroBoleta").Value)
         Catch ex As Exception
             tran.Rollback()
+            Throw
+        Finally
+            cnx.Close()
         End Try
-        cnx.Close()
         Return retorno
     End Function
 

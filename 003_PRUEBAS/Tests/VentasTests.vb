@@ -95,11 +95,12 @@ Public Class VentasTests
     End Sub
 
     <Fact>
-    Public Sub UnDetalleQueNoSeGuardaNoDejaNadaYDevuelveVacio()
+    Public Sub UnDetalleQueNoSeGuardaNoDejaNadaYLanzaElError()
         Dim factura As New E_Factura With {.Serie = "F099", .IdCliente = NuevoCliente("Cliente Fallido"), .IdEmpleado = 1, .FechaEmision = "2026-11-22",
             .NroGuia = "", .Igv = 0.18, .TipoMoneda = "1", .ValorMoneda = 1, .Estado = 1}
-        Assert.Equal("", New D_Factura().RegistrarFacturaDAL(Detalle({DBNull.Value, 1, 5}), factura))
-        Assert.Equal("", New D_Boleta().RegistrarBoletaDAL(Detalle({DBNull.Value, 1, 5}), New E_Boleta With {.Serie = "B099", .FechaEmision = "2026-11-22"}))
+        Assert.Throws(Of SqlException)(Function() New D_Factura().RegistrarFacturaDAL(Detalle({DBNull.Value, 1, 5}), factura))
+        Assert.Throws(Of SqlException)(Function() New D_Boleta().RegistrarBoletaDAL(Detalle({DBNull.Value, 1, 5}),
+                                                                                     New E_Boleta With {.Serie = "B099", .FechaEmision = "2026-11-22"}))
         Dim helper As New ClsHelper
         Assert.Equal(0, CInt(helper.HelperEscalarParam("SELECT COUNT(*) FROM FACTURA WHERE NroSerie = @Serie", New SqlParameter("@Serie", "F099"))))
         Assert.Equal(0, CInt(helper.HelperEscalarParam("SELECT COUNT(*) FROM BOLETA WHERE NroSerie = @Serie", New SqlParameter("@Serie", "B099"))))
