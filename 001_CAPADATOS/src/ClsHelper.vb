@@ -27,8 +27,8 @@ Public Class ClsHelper
 
         Dim accessDrabevio As String = "" 'String.Empty 
         If File.Exists(pathcomp) Then
-            Dim fs As New FileStream(My.Application.Info.DirectoryPath & "\Drabevio.dll", FileMode.Open)
-            Dim f As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            Dim fs As New FileStream(pathcomp, FileMode.Open)
+            Dim f As New BinaryFormatter()
             f.Binder = New BinderSoloCadena()
             accessDrabevio = CType(f.Deserialize(fs), String)
             accessDrabevio = DecryptString(accessDrabevio, "<SECRET_KEY>", CipherMode.ECB)
@@ -65,9 +65,8 @@ Public Class ClsHelper
         m_objcrypto.Mode = CyphMode
         For intCounter = 0 To byteBuff.Length - 1
             Dim intHex As Integer
-            intHex = CType(Convert.ToInt32(InputString.Substring((intCounter * 2), 2), 16), Integer)
+            intHex = Convert.ToInt32(InputString.Substring(intCounter * 2, 2), 16)
             Dim inttemp As New ByteConverter()
-            byteBuff(intCounter) = New Byte
             byteBuff(intCounter) = CType(inttemp.ConvertTo(intHex, GetType(Byte)), Byte)
         Next
 
@@ -99,7 +98,7 @@ Public Class ClsHelper
         End If
         Dim cnx As New SqlConnection(conex)
         Dim cmd As New SqlCommand(nompro, cnx)
-        Dim par As New SqlParameter
+        Dim par As SqlParameter
         Dim dta As SqlDataAdapter
         Dim dtt As DataTable
         Dim cnt As Integer
@@ -139,7 +138,7 @@ Public Class ClsHelper
 
         Dim cnx As New SqlConnection(conex)
         Dim cmd As New SqlCommand(nompro, cnx)
-        Dim par As New SqlParameter
+        Dim par As SqlParameter
         Dim cnt As Integer
         Dim ret As Integer
 
@@ -156,7 +155,6 @@ Public Class ClsHelper
                 End If
             Next par
 
-            ret = 0
             ret = cmd.ExecuteNonQuery
         Finally
             cnx.Close()
@@ -178,7 +176,7 @@ Public Class ClsHelper
 
         Dim cnx As New SqlConnection(conex)
         Dim cmd As New SqlCommand(nompro, cnx)
-        Dim par As New SqlParameter
+        Dim par As SqlParameter
         Dim cnt As Integer
         Dim ret As Integer
         Dim output As Integer
@@ -201,8 +199,7 @@ Public Class ClsHelper
                 End If
             Next par
 
-            ret = 0
-            ret = cmd.ExecuteNonQuery
+            cmd.ExecuteNonQuery()
             ret = CInt(cmd.Parameters(output + 1).Value)
         Finally
             cnx.Close()
@@ -218,7 +215,6 @@ Public Class ClsHelper
 
         Dim cnx As New SqlConnection(conex)
         Dim cmd As New SqlCommand(nompro, cnx)
-        Dim par As New SqlParameter
         Dim param As SqlParameter
         Dim retorno As Integer
 
@@ -238,7 +234,6 @@ Public Class ClsHelper
             param.SqlDbType = SqlDbType.Structured
             param.TypeName = "dbo.LocationTableType"
 
-            retorno = 0
             retorno = cmd.ExecuteNonQuery
         Finally
             cnx.Close()
@@ -258,7 +253,6 @@ Public Class ClsHelper
 
         Dim cnx As New SqlConnection(conex)
         Dim cmd As New SqlCommand(nompro, cnx)
-        Dim par As New SqlParameter
         Dim param As SqlParameter
         Dim retorno As String
 
@@ -285,7 +279,6 @@ Public Class ClsHelper
             param.SqlDbType = SqlDbType.Structured
             param.TypeName = "dbo.LocationTableType"
 
-            retorno = ""
             cmd.ExecuteNonQuery()
             retorno = CStr(cmd.Parameters("@NroProf").Value)
 
@@ -307,7 +300,6 @@ Public Class ClsHelper
 
         Dim cnx As New SqlConnection(conex)
         Dim cmd As New SqlCommand(nompro, cnx)
-        Dim par As New SqlParameter
         Dim param As SqlParameter
         Dim retorno As String
 
@@ -335,7 +327,6 @@ Public Class ClsHelper
             param.SqlDbType = SqlDbType.Structured
             param.TypeName = "dbo.LocationDetProfProveedor"
 
-            retorno = ""
             cmd.ExecuteNonQuery()
             retorno = CStr(cmd.Parameters("@NroProf").Value)
 
@@ -358,7 +349,6 @@ Public Class ClsHelper
 
         Dim cnx As New SqlConnection(conex)
         Dim cmd As New SqlCommand(nompro, cnx)
-        Dim par As New SqlParameter
         Dim param As SqlParameter
         Dim retorno As String
 
@@ -379,7 +369,6 @@ Public Class ClsHelper
             param.SqlDbType = SqlDbType.Structured
             param.TypeName = "dbo.LocationDetGuiaRemision"
 
-            retorno = ""
             cmd.ExecuteNonQuery()
             retorno = CStr(cmd.Parameters("@NroGuiaRemision").Value)
 
@@ -395,7 +384,6 @@ Public Class ClsHelper
 
         Dim cnx As New SqlConnection(conex)
         Dim cmd As New SqlCommand(nompro, cnx)
-        Dim par As New SqlParameter
         Dim param As SqlParameter
         Dim retorno As String
 
@@ -421,7 +409,6 @@ Public Class ClsHelper
             param.SqlDbType = SqlDbType.Structured
             param.TypeName = "dbo.LocationTableTypeOC"
 
-            retorno = ""
             cmd.ExecuteNonQuery()
             retorno = CStr(cmd.Parameters("@NroOC").Value)
 
@@ -439,7 +426,6 @@ Public Class ClsHelper
         Dim retorno As String = ""
         Dim cnx As New SqlConnection(conex)
         Dim cmd As New SqlCommand(nompro, cnx)
-        Dim par As New SqlParameter
         cmd.CommandType = CommandType.StoredProcedure
         cnx.Open()
 
@@ -481,7 +467,6 @@ Public Class ClsHelper
 
         Dim cnx As New SqlConnection(conex)
         Dim cmd As New SqlCommand(nompro, cnx)
-        Dim par As New SqlParameter
         Dim param As SqlParameter
         Dim retorno As String = ""
         cmd.CommandType = CommandType.StoredProcedure
@@ -528,7 +513,6 @@ Public Class ClsHelper
         Dim Qry As String = " SELECT idSubCategoria,Nombre,idLinea FROM SUB_CATEGORIA WHERE estado =1"
         Dim cnx As New SqlConnection(conex)
         Dim cmd As New SqlCommand(Qry, cnx)
-        Dim par As New SqlParameter
         Dim dta As SqlDataAdapter
         Dim dtt As DataTable
 
