@@ -27,28 +27,20 @@ Public Class D_Kardex
     End Function
 
     Public Function USP_KARDEX_LISTAR_DA(obje As E_Kardex) As DataTable
-        Dim TablaRespuesta As DataTable
         ' KardexFecha1 and KardexFecha2 bound the listing, and the report methods below take the
         ' same pair.
-        TablaRespuesta = helper.HelperQry("USP_KARDEX_LISTAR", obje.KardexFecha1, obje.KardexFecha2)
-        Return TablaRespuesta
+        Return helper.HelperQry("USP_KARDEX_LISTAR", obje.KardexFecha1, obje.KardexFecha2)
     End Function
 
     Public Function USP_REPORTE_REGISTRO_VENTA_DA(obje As E_Kardex) As DataTable
-        Dim TablaRespuesta As DataTable
         ' The method names start with USP_ but call SPR_ report procedures, so search the database
         ' by the quoted name.
-        TablaRespuesta = helper.HelperQry("SPR_REPORTE_REGISTRO_VENTA", obje.KardexFecha1, obje.KardexFecha2)
-        Return TablaRespuesta
+        Return helper.HelperQry("SPR_REPORTE_REGISTRO_VENTA", obje.KardexFecha1, obje.KardexFecha2)
     End Function
     Public Function USP_REPORTE_REGISTRO_COMPRA_DA(obje As E_Kardex) As DataTable
-        Dim TablaRespuesta As DataTable
-        TablaRespuesta = helper.HelperQry("SPR_REPORTE_REGISTRO_COMPRA", obje.KardexFecha1, obje.KardexFecha2)
-        Return TablaRespuesta
+        Return helper.HelperQry("SPR_REPORTE_REGISTRO_COMPRA", obje.KardexFecha1, obje.KardexFecha2)
     End Function
     Public Function USP_GUIA_ENTRADA_DETALLE_DA(obje As E_Kardex) As DataTable
-        Dim TablaRespuesta As DataTable
-        TablaRespuesta = helper.HelperQry("SPR_GUIA_ENTRADA_DETALLE", obje.Nro_guiaE)
-        Return TablaRespuesta
+        Return helper.HelperQry("SPR_GUIA_ENTRADA_DETALLE", obje.Nro_guiaE)
     End Function
 End Class
