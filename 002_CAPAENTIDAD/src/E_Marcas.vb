@@ -5,7 +5,7 @@
 Public Class E_Marcas
     Private xtipofiltro As Integer
     Private xfiltro As String
-    Private xEstado As String
+    Private xEstado As Integer
     Private xCodigo As Integer
     Private xDescripcion As String
 

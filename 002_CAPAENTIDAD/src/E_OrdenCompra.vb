@@ -31,7 +31,7 @@ Public Class E_OrdenCompra
     Private xtipofiltro As Integer
     Private xfiltro As String
     Private xEstado As Integer
-    Private xLinea As String
+    Private xLinea As Integer
     ''' <summary>
     ''' IdProform is String, while IdProv, IdProd and IdProyec are Integer.
     ''' </summary>

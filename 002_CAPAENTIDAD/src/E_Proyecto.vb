@@ -6,7 +6,7 @@ Public Class E_Proyecto
 
     Private xtipofiltro As Integer
     Private xfiltro As String
-    Private xCodigo As String
+    Private xCodigo As Integer
     Private xOpcion As Integer
     Private xFecha1 As String
     Private xFecha2 As String

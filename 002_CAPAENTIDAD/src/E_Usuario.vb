@@ -1,6 +1,6 @@
 ''' <summary>
-''' Holder for login and workstation details plus company data. Every field is declared String, and
-''' nothing is trimmed or validated.
+''' Holder for login and workstation details plus company data. Every field but Estado is declared
+''' String, and nothing is trimmed or validated.
 ''' </summary>
 Public Class E_Usuario
     Private _Usuario As String
@@ -17,7 +17,7 @@ Public Class E_Usuario
     Private _Tel As String
     Private _Direccion As String
     Private _Ruta As String
-    Private _Estado As String
+    Private _Estado As Integer
 
     Property Usuario() As String
         Get
