@@ -14,8 +14,7 @@ Public Class E_Subcategoria
             xopcion = value
         End Set
         Get
-            ' The parentheses around the field have no effect on the returned value.
-            Return (xopcion)
+            Return xopcion
         End Get
     End Property
     Property idLinea() As Integer
@@ -23,7 +22,7 @@ Public Class E_Subcategoria
             xidLinea = value
         End Set
         Get
-            Return (xidLinea)
+            Return xidLinea
         End Get
     End Property
     Property idSubCategoria() As Integer
@@ -31,7 +30,7 @@ Public Class E_Subcategoria
             xidSubCategoria = value
         End Set
         Get
-            Return (xidSubCategoria)
+            Return xidSubCategoria
         End Get
     End Property
     Property Descripcion() As String
@@ -39,7 +38,7 @@ Public Class E_Subcategoria
             xDescripcion = value
         End Set
         Get
-            Return (xDescripcion)
+            Return xDescripcion
         End Get
     End Property
     Property estado() As Integer
@@ -47,7 +46,7 @@ Public Class E_Subcategoria
             xestado = value
         End Set
         Get
-            Return (xestado)
+            Return xestado
         End Get
     End Property
 
